@@ -33,7 +33,7 @@ Partial Public Class frmAbout
         'btnClose1
         '
         Me.btnClose1.Location = New System.Drawing.Point(184, 242)
-        Me.btnClose1.Size = New System.Drawing.Size(48, 20)
+        Me.btnClose1.Size = New System.Drawing.Size(48, 22)
         Me.btnClose1.Text = "Close"
         '
         'lblAbout
@@ -60,7 +60,7 @@ Partial Public Class frmAbout
         'btnClose2
         '
         Me.btnClose2.Location = New System.Drawing.Point(184, 240)
-        Me.btnClose2.Size = New System.Drawing.Size(48, 20)
+        Me.btnClose2.Size = New System.Drawing.Size(48, 22)
         Me.btnClose2.Text = "Close"
         '
         'PictureBox2

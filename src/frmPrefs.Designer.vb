@@ -42,7 +42,7 @@ Partial Public Class frmPrefs
 		'btnDone
 		'
 		Me.btnDone.Location = New System.Drawing.Point(176, 240)
-		Me.btnDone.Size = New System.Drawing.Size(56, 20)
+		Me.btnDone.Size = New System.Drawing.Size(56, 22)
 		Me.btnDone.Text = "Done"
 		'rdoPressureMB
 		'

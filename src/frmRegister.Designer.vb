@@ -31,7 +31,7 @@ Partial Public Class frmRegister
         Me.Panel1.Controls.Add(Me.PictureBox2)
         Me.Panel1.Size = New System.Drawing.Size(246, 302)
         Me.btnContinue.Location = New System.Drawing.Point(61, 136)
-        Me.btnContinue.Size = New System.Drawing.Size(130, 20)
+        Me.btnContinue.Size = New System.Drawing.Size(130, 22)
         Me.btnContinue.Text = "Continue with Trial"
         Me.btnCode.Location = New System.Drawing.Point(133, 104)
         Me.btnCode.Size = New System.Drawing.Size(78, 22)

@@ -62,7 +62,7 @@ Partial Class frmSelectCity
         '
         Me.btnDone.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular)
         Me.btnDone.Location = New System.Drawing.Point(173, 246)
-        Me.btnDone.Size = New System.Drawing.Size(56, 20)
+        Me.btnDone.Size = New System.Drawing.Size(56, 22)
         Me.btnDone.Text = "Done"
         '
         'btnPreset5
@@ -128,13 +128,13 @@ Partial Class frmSelectCity
         'btnClear
         '
         Me.btnClear.Location = New System.Drawing.Point(16, 232)
-        Me.btnClear.Size = New System.Drawing.Size(56, 20)
+        Me.btnClear.Size = New System.Drawing.Size(56, 22)
         Me.btnClear.Text = "Clear"
         '
         'btnSave
         '
         Me.btnSave.Location = New System.Drawing.Point(168, 232)
-        Me.btnSave.Size = New System.Drawing.Size(56, 20)
+        Me.btnSave.Size = New System.Drawing.Size(56, 22)
         Me.btnSave.Text = "Save"
         '
         'cboUSStates

@@ -543,45 +543,45 @@ Partial Public Class frmWeather
         'If the condition number received from the download matches the file's
         'name, the file is shown.  Otherwise, a blank "no data" bitmap appears.
         If CurrentCityWeatherForecast.Day1Sky <> "" And CurrentCityWeatherForecast.Day1Sky <> "--" Then
-            bmpWeather1.Image = New Bitmap(AppPath() & "\" & CurrentCityWeatherForecast.Day1Sky & ".bmp")
+            bmpWeather1.Image = New Bitmap(AppPath() & "/" & CurrentCityWeatherForecast.Day1Sky & ".bmp")
         Else
-            bmpWeather1.Image = New Bitmap(AppPath() & "\" & "nodata.bmp")
+            bmpWeather1.Image = New Bitmap(AppPath() & "/" & "nodata.bmp")
         End If
 
         If CurrentCityWeatherForecast.Day2Sky <> "" And CurrentCityWeatherForecast.Day2Sky <> "--" Then
-            bmpWeather2.Image = New Bitmap(AppPath() & "\" & CurrentCityWeatherForecast.Day2Sky & ".bmp")
+            bmpWeather2.Image = New Bitmap(AppPath() & "/" & CurrentCityWeatherForecast.Day2Sky & ".bmp")
         Else
-            bmpWeather2.Image = New Bitmap(AppPath() & "\" & "nodata.bmp")
+            bmpWeather2.Image = New Bitmap(AppPath() & "/" & "nodata.bmp")
         End If
 
         If CurrentCityWeatherForecast.Day3Sky <> "" And CurrentCityWeatherForecast.Day3Sky <> "--" Then
-            bmpWeather3.Image = New Bitmap(AppPath() & "\" & CurrentCityWeatherForecast.Day3Sky & ".bmp")
+            bmpWeather3.Image = New Bitmap(AppPath() & "/" & CurrentCityWeatherForecast.Day3Sky & ".bmp")
         Else
-            bmpWeather3.Image = New Bitmap(AppPath() & "\" & "nodata.bmp")
+            bmpWeather3.Image = New Bitmap(AppPath() & "/" & "nodata.bmp")
         End If
 
         If CurrentCityWeatherForecast.Day4Sky <> "" And CurrentCityWeatherForecast.Day4Sky <> "--" Then
-            bmpWeather4.Image = New Bitmap(AppPath() & "\" & CurrentCityWeatherForecast.Day4Sky & ".bmp")
+            bmpWeather4.Image = New Bitmap(AppPath() & "/" & CurrentCityWeatherForecast.Day4Sky & ".bmp")
         Else
-            bmpWeather4.Image = New Bitmap(AppPath() & "\" & "nodata.bmp")
+            bmpWeather4.Image = New Bitmap(AppPath() & "/" & "nodata.bmp")
         End If
 
         If CurrentCityWeatherForecast.Day5Sky <> "" And CurrentCityWeatherForecast.Day5Sky <> "--" Then
-            bmpWeather5.Image = New Bitmap(AppPath() & "\" & CurrentCityWeatherForecast.Day5Sky & ".bmp")
+            bmpWeather5.Image = New Bitmap(AppPath() & "/" & CurrentCityWeatherForecast.Day5Sky & ".bmp")
         Else
-            bmpWeather5.Image = New Bitmap(AppPath() & "\" & "nodata.bmp")
+            bmpWeather5.Image = New Bitmap(AppPath() & "/" & "nodata.bmp")
         End If
 
         If CurrentCityWeatherForecast.Day6Sky <> "" And CurrentCityWeatherForecast.Day6Sky <> "--" Then
-            bmpWeather6.Image = New Bitmap(AppPath() & "\" & CurrentCityWeatherForecast.Day6Sky & ".bmp")
+            bmpWeather6.Image = New Bitmap(AppPath() & "/" & CurrentCityWeatherForecast.Day6Sky & ".bmp")
         Else
-            bmpWeather6.Image = New Bitmap(AppPath() & "\" & "nodata.bmp")
+            bmpWeather6.Image = New Bitmap(AppPath() & "/" & "nodata.bmp")
         End If
 
         If CurrentCityWeatherForecast.Day7Sky <> "" And CurrentCityWeatherForecast.Day7Sky <> "--" Then
-            bmpWeather7.Image = New Bitmap(AppPath() & "\" & CurrentCityWeatherForecast.Day7Sky & ".bmp")
+            bmpWeather7.Image = New Bitmap(AppPath() & "/" & CurrentCityWeatherForecast.Day7Sky & ".bmp")
         Else
-            bmpWeather7.Image = New Bitmap(AppPath() & "\" & "nodata.bmp")
+            bmpWeather7.Image = New Bitmap(AppPath() & "/" & "nodata.bmp")
         End If
 
         MakeBoxesVisible()
@@ -933,7 +933,7 @@ Partial Public Class frmWeather
     End Sub
 
     Private Sub mnuPreset3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPreset3.Click
-        If boolPreset2Changed = False Then
+        If boolPreset3Changed = False Then
             If mnuPreset3.Text <> "3. <Unassigned>" Then
                 LoadCityForecast("preset3forecast")
                 LoadCityConditions("preset3current")
@@ -1083,15 +1083,12 @@ Partial Public Class frmWeather
     End Sub
 
     ''' <summary>
-    ''' All seven boxes are hidden first and only GetImages makes them visible again, so they stay
-    ''' hidden when boolCurrentData is False. Landscape means screen width greater than height. Each
+    ''' The seven boxes are hidden only when boolCurrentData is False, and GetImages shows them
+    ''' otherwise; hiding and showing them on every paint would raise this paint again. Landscape means screen width greater than height. Each
     ''' branch uses its own hard-coded coordinates, so an item moved in one layout has to be moved
     ''' in the other as well.
     ''' </summary>
     Private Sub PictureBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
-
-        'Make all images invisible
-        MakeBoxesInvisible()
 
         'Set the forecast images.  This will occur once the XML download
         'has been completed.
@@ -1232,6 +1229,8 @@ Partial Public Class frmWeather
 
             End If
         Else
+            'Make all images invisible
+            MakeBoxesInvisible()
             'Find out if the screen is landscape or portrait mode.
             If Screen.PrimaryScreen.Bounds.Width > Screen.PrimaryScreen.Bounds.Height Then
                 g.DrawString("Please update your weather content to get the latest forecasts.", fnt4, brush1, 8, 100)
@@ -1363,7 +1362,7 @@ Partial Public Class frmWeather
     End Sub
 
     'Exit the application when the form is closed
-    Private Sub frmWeather_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frmWeather_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         ' Ends the message loop started by Application.Run in Main, rather than closing only this
         ' form.
         Application.Exit()

@@ -388,7 +388,7 @@ Module modDB
         ' GetDirectoryName drops the executable's file name: "\Program Files\App\App.exe" gives
         ' "\Program Files\App".
         strAppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly. _
-                                                        GetExecutingAssembly().GetName().CodeBase.ToString())
+                                                        GetExecutingAssembly().Location)
         Return strAppPath
     End Function
 

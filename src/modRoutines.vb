@@ -242,7 +242,7 @@ Module modRoutines
         AddC("Romania", a)
         AddC("Russian Federation", a)
         AddC("S. Georgia & S. Sandwich Isls.", a)
-        AddC("SaintHelena", a)
+        AddC("Saint Helena", a)
         AddC("Saint Kitts & Nevis", a)
         AddC("Saint Lucia", a)
         AddC("San Marino", a)
@@ -1812,7 +1812,7 @@ Module modRoutines
 
         ' The day of the month is added last, after the leap adjustment. Example: 31 December in a
         ' listed year gives 334 + 1 + 31 = 366.
-        intDayOfYear = intDayOfYear + Day(Now())
+        intDayOfYear = intDayOfYear + DateAndTime.Day(Now())
 
     End Sub
 
