@@ -768,8 +768,9 @@ Public Class frmSelectCity
         If CurrSection <> "" Then
             DoSave()
             e.Cancel = True
+        Else
+            Me.Close()
         End If
-        Me.Close()
     End Sub
 
 End Class
