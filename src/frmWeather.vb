@@ -1084,9 +1084,9 @@ Partial Public Class frmWeather
 
     ''' <summary>
     ''' The seven boxes are hidden only when boolCurrentData is False, and GetImages shows them
-    ''' otherwise; hiding and showing them on every paint would raise this paint again. Landscape means screen width greater than height. Each
-    ''' branch uses its own hard-coded coordinates, so an item moved in one layout has to be moved
-    ''' in the other as well.
+    ''' otherwise; hiding and showing them on every paint would raise this paint again. Landscape
+    ''' means screen width greater than height. Each branch uses its own hard-coded coordinates, so
+    ''' an item moved in one layout has to be moved in the other as well.
     ''' </summary>
     Private Sub PictureBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox1.Paint
 

@@ -169,23 +169,18 @@ Public Class CityTests
         strPreset4City = "D1" : strPreset4State = "D2" : strPreset4Country = "D3" : strPreset4LocationId = "D4" : strPreset4CurrCondId = "D5"
         strPreset5City = "E1" : strPreset5State = "E2" : strPreset5Country = "E3" : strPreset5LocationId = "E4" : strPreset5CurrCondId = "E5"
         strTempPref = "C" : strWindspeedPref = "kph" : strPressurePref = "mb"
-        SaveCitySettings()
-        Dim Saved As String() = {strHomeCity, strHomeState, strHomeCountry, strHomeLocationId, strHomeCurrCondId,
+        Dim Positions As Func(Of String()) = Function() {strHomeCity, strHomeState, strHomeCountry, strHomeLocationId, strHomeCurrCondId,
             strPreset1City, strPreset1State, strPreset1Country, strPreset1LocationId, strPreset1CurrCondId,
             strPreset2City, strPreset2State, strPreset2Country, strPreset2LocationId, strPreset2CurrCondId,
             strPreset3City, strPreset3State, strPreset3Country, strPreset3LocationId, strPreset3CurrCondId,
             strPreset4City, strPreset4State, strPreset4Country, strPreset4LocationId, strPreset4CurrCondId,
             strPreset5City, strPreset5State, strPreset5Country, strPreset5LocationId, strPreset5CurrCondId,
             strTempPref, strWindspeedPref, strPressurePref}
+        SaveCitySettings()
+        Dim Saved As String() = Positions()
         strHomeCity = "" : strPreset3LocationId = "" : strPreset5CurrCondId = "" : strTempPref = "" : strPressurePref = ""
         GetCitySettings()
-        Assert.Equal(Saved, {strHomeCity, strHomeState, strHomeCountry, strHomeLocationId, strHomeCurrCondId,
-            strPreset1City, strPreset1State, strPreset1Country, strPreset1LocationId, strPreset1CurrCondId,
-            strPreset2City, strPreset2State, strPreset2Country, strPreset2LocationId, strPreset2CurrCondId,
-            strPreset3City, strPreset3State, strPreset3Country, strPreset3LocationId, strPreset3CurrCondId,
-            strPreset4City, strPreset4State, strPreset4Country, strPreset4LocationId, strPreset4CurrCondId,
-            strPreset5City, strPreset5State, strPreset5Country, strPreset5LocationId, strPreset5CurrCondId,
-            strTempPref, strWindspeedPref, strPressurePref})
+        Assert.Equal(Saved, Positions())
         Assert.Equal("H1, TX", strHomeCityState)
     End Sub
 
