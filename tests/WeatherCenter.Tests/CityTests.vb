@@ -15,6 +15,12 @@ Public Class CityTests
         Return OpenOf(Of frmSelectCity)().Single()
     End Function
 
+    Private Function OpenPreferences(ByVal Main As frmWeather) As frmPrefs
+        Main.mnuPrefs.PerformClick()
+        Pump()
+        Return OpenOf(Of frmPrefs)().Single()
+    End Function
+
     <Fact>
     Public Sub ChangeCitiesSavesAUkCityToHomeAndTheMenuNamesIt()
         Dim Main As frmWeather = StartPastTheNag()
@@ -186,10 +192,7 @@ Public Class CityTests
 
     <Fact>
     Public Sub PreferencesAreSavedAndReadAtTheNextStart()
-        Dim Main As frmWeather = StartPastTheNag()
-        Main.mnuPrefs.PerformClick()
-        Pump()
-        Dim Prefs As frmPrefs = OpenOf(Of frmPrefs)().Single()
+        Dim Prefs As frmPrefs = OpenPreferences(StartPastTheNag())
         Assert.True(Prefs.rdoTempFahrenheit.Checked)
         Assert.True(Prefs.rdoWindMPH.Checked)
         Assert.True(Prefs.rdoPressureIN.Checked)
@@ -205,9 +208,7 @@ Public Class CityTests
         Assert.Contains("PressurePref=""mb""", Config)
 
         strTempPref = "" : strWindspeedPref = "" : strPressurePref = ""
-        StartPastTheNag().mnuPrefs.PerformClick()
-        Pump()
-        Prefs = OpenOf(Of frmPrefs)().Single()
+        Prefs = OpenPreferences(StartPastTheNag())
         Assert.True(Prefs.rdoTempCelsius.Checked)
         Assert.True(Prefs.rdoWindKPH.Checked)
         Assert.True(Prefs.rdoPressureMB.Checked)
@@ -215,9 +216,7 @@ Public Class CityTests
 
     <Fact>
     Public Sub ClosingPreferencesWithoutDoneKeepsTheChoice()
-        StartPastTheNag().mnuPrefs.PerformClick()
-        Pump()
-        Dim Prefs As frmPrefs = OpenOf(Of frmPrefs)().Single()
+        Dim Prefs As frmPrefs = OpenPreferences(StartPastTheNag())
         Prefs.rdoTempCelsius.Checked = True
         Prefs.Close()
         Pump()
