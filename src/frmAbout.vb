@@ -84,12 +84,12 @@ Partial Public Class frmAbout
     End Sub
 
     ''' <summary>
-    ''' Both panels are hidden here, and only Load makes one visible again. Sizes assume a
-    ''' 320-pixel-wide landscape screen.
+    ''' Only the panel that AboutView names stays visible, so a Resize after Load keeps it shown.
+    ''' Sizes assume a 320-pixel-wide landscape screen.
     ''' </summary>
     Private Sub LandscapeMode()
-        pnlFentabex.Visible = False
-        pnlProgram.Visible = False
+        pnlFentabex.Visible = (AboutView = "fentabex")
+        pnlProgram.Visible = (AboutView <> "fentabex")
 
         PictureBox1.Location = New System.Drawing.Point(62, 8)
         PictureBox1.Size = New System.Drawing.Size(320, 320)

@@ -417,7 +417,7 @@ Public Class frmSelectCity
     ''' <summary>
     ''' Fills the strTemp fields from the City whose name equals lstCities.Text and whose
     ''' CountryCode equals strCountryCode. If several match, the last one wins. If none matches, the
-    ''' strTemp fields keep whatever they held before.
+    ''' strTemp fields stay as FindLocationId cleared them.
     ''' </summary>
     Private Sub GetXMLFileDetails(ByVal strFile As String, ByVal strCountryCode As String)
 
@@ -481,6 +481,13 @@ Public Class frmSelectCity
     ''' </summary>
     Private Sub FindLocationId()
         Dim strCountryCode, strStateCode As String
+        ' Cleared first, so that a selection that matches no city saves an empty entry and not the
+        ' entry edited before.
+        strTempCity = ""
+        strTempState = ""
+        strTempCountry = ""
+        strTempLocationId = ""
+        strTempCurrentCondId = ""
         ' The US is recognised by its exact display name, the same text the selection handler
         ' tests.
         If cboCountries.Text = "United States of America" Then

@@ -722,6 +722,10 @@ Module modRoutines
                     intDayOfYear = intDayOfYear + 1
                 End If
 
+                If Year(Now) = 2021 Then
+                    intDayOfYear = intDayOfYear + 1
+                End If
+
             End If
 
 
@@ -1761,8 +1765,8 @@ Module modRoutines
 
     ''' <summary>
     ''' Sets intDayOfYear to the days in the earlier months plus today's day of the month. Example:
-    ''' 5 March in a year not listed below gives 59 + 5 = 64. Only the listed years get one day
-    ''' added; any other year is treated as having 365 days.
+    ''' 5 March in a year not listed below gives 59 + 5 = 64. From March on, the listed years get one
+    ''' day added; any other year is treated as having 365 days.
     ''' </summary>
     Public Sub GetDayOfYear()
         Select Case Month(Now())
@@ -1795,20 +1799,22 @@ Module modRoutines
         End Select
         ' add +1 for leap years
 
-        Select Case Year(Now())
-            ' The year checks in the rollover step of LoadCityForecast depend on this list.
-            Case Is = 2004
-                intDayOfYear = intDayOfYear + 1
-            Case Is = 2008
-                intDayOfYear = intDayOfYear + 1
-            Case Is = 2012
-                intDayOfYear = intDayOfYear + 1
-            Case Is = 2016
-                intDayOfYear = intDayOfYear + 1
-            Case Is = 2020
-                intDayOfYear = intDayOfYear + 1
+        If Month(Now()) > 2 Then
+            Select Case Year(Now())
+                ' The year checks in the rollover step of LoadCityForecast depend on this list.
+                Case Is = 2004
+                    intDayOfYear = intDayOfYear + 1
+                Case Is = 2008
+                    intDayOfYear = intDayOfYear + 1
+                Case Is = 2012
+                    intDayOfYear = intDayOfYear + 1
+                Case Is = 2016
+                    intDayOfYear = intDayOfYear + 1
+                Case Is = 2020
+                    intDayOfYear = intDayOfYear + 1
 
-        End Select
+            End Select
+        End If
 
         ' The day of the month is added last, after the leap adjustment. Example: 31 December in a
         ' listed year gives 334 + 1 + 31 = 366.

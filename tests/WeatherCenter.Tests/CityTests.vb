@@ -70,6 +70,12 @@ Public Class CityTests
         Cities.btnSave.PerformClick()
         Assert.Equal("Jamestown", strPreset3City)
         Assert.Equal("SH01", strPreset3LocationId)
+
+        Cities.btnPreset4.PerformClick()
+        Cities.lstCities.SelectedIndex = -1
+        Cities.btnSave.PerformClick()
+        Assert.Equal("", strPreset4City)
+        Assert.Equal("", strPreset4LocationId)
     End Sub
 
     <Fact>

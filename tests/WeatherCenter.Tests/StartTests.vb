@@ -84,6 +84,8 @@ Public Class StartTests
         Dim About As frmAbout = OpenOf(Of frmAbout)().Single()
         Assert.True(About.pnlProgram.Visible)
         Assert.False(About.pnlFentabex.Visible)
+        About.Width += 1
+        Assert.True(About.pnlProgram.Visible)
         About.btnClose2.PerformClick()
         Pump()
         Assert.Empty(OpenOf(Of frmAbout)())
@@ -91,6 +93,7 @@ Public Class StartTests
         Main.mnuAboutFentabex.PerformClick()
         Pump()
         About = OpenOf(Of frmAbout)().Single()
+        About.Width += 1
         Assert.True(About.pnlFentabex.Visible)
         Assert.StartsWith("fentabex produces", About.lblAbout.Text)
         About.btnClose1.PerformClick()

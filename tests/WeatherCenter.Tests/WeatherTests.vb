@@ -106,6 +106,8 @@ Public Class WeatherTests
         Assert.Contains("LocationId=""XX01""", Saved)
         Assert.Contains("Day7High=""70""", Saved)
         Assert.Contains("Day7Moonphase=""F""", Saved)
+        Assert.True(ParseData("349,XX02," & Days.Remove(Days.Length - 5) & "," & vbCrLf, New tForecastRecord()))
+        Assert.Contains("LocationId=""XX02""", File.ReadAllText(Beside("preset5forecast.xml")))
         Assert.True(ParseConditionsData("349,ZZZ,1,2,3,4,5,6,7,8,9,10,11,12,13," & vbCrLf & "349,XX01C,50,40,70,5,90,0,30.01,Fog,70,900,3,50,48," & vbCrLf, New tConditionsRecord()))
         Saved = File.ReadAllText(Beside("preset5current.xml"))
         Assert.Contains("ConditionsId=""XX01C""", Saved)
