@@ -2,6 +2,15 @@ Partial Public Class frmAbout
 
     '  Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            Font8Regular.Dispose()
+            Font10Regular.Dispose()
+            Font10Bold.Dispose()
+            Font8Bold.Dispose()
+            Font14Bold.Dispose()
+            YellowBrush.Dispose()
+            WhiteBrush.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
     Friend WithEvents lblAbout As System.Windows.Forms.Label

@@ -3,6 +3,11 @@ Partial Public Class frmRegister
 
     'Form overrides dispose to clean up the component list.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            brush3.Dispose()
+            fnt3.Dispose()
+            fnt.Dispose()
+        End If
         MyBase.Dispose(disposing)
     End Sub
 

@@ -81,6 +81,9 @@ Module modDownloading
                httResp.Close()
             End If
             Exit Sub
+         Finally
+            ' Closing the response also closes its stream when reading or parsing fails.
+            If Not objHttpWResponse Is Nothing Then objHttpWResponse.Close()
          End Try
       Else
          ' Style 48 is MsgBoxStyle.Exclamation. This branch is also taken when the probe site
@@ -141,6 +144,9 @@ Module modDownloading
                httResp.Close()
             End If
             Exit Sub
+         Finally
+            ' Closing the response also closes its stream when reading or parsing fails.
+            If Not objHttpWResponse Is Nothing Then objHttpWResponse.Close()
          End Try
       Else
          ' Style 48 is MsgBoxStyle.Exclamation. This branch is also taken when the probe site
