@@ -64,9 +64,9 @@ Public Class frmSelectCity
 
     Private Function GetCityState(ByVal strCity As String, ByVal strState As String) As String
         If strState <> "" Then
-            ' Shows the GStAb value from its third character on, which is where GetUSCities reads
-            ' the two-letter state code.
-            GetCityState = strCity & ", " & Mid(GStAb(strState), 3)
+            ' Shows the GetStateCode value from its third character on, which is where GetUSCities
+            ' reads the two-letter state code.
+            GetCityState = strCity & ", " & Mid(GetStateCode(strState), 3)
         Else
             GetCityState = strCity
         End If
@@ -242,7 +242,7 @@ Public Class frmSelectCity
             lstCities.Items.Clear()
             If cboCountries.Text <> "United States of America" Then
                 cboUSStates.Visible = False
-                strCountryCode = GCnAb(cboCountries.Text)
+                strCountryCode = GetCountryCode(cboCountries.Text)
                 lstCities.Visible = False
                 ' The UK code is routed before the first-letter table, which would otherwise send
                 ' it to list6 with the other S to U codes.
@@ -299,7 +299,7 @@ Public Class frmSelectCity
                 ' 0. GetUSCities clears first, so loading twice does not duplicate entries.
                 cboUSStates.SelectedIndex = 0
                 cboUSStates.Visible = True
-                strStateCode = GStAb(cboUSStates.Text)
+                strStateCode = GetStateCode(cboUSStates.Text)
                 GetUSCities(strStateCode)
                 If Screen.PrimaryScreen.Bounds.Width > Screen.PrimaryScreen.Bounds.Height Then
                     lstCities.Location = New Point(56, 60)
@@ -325,8 +325,8 @@ Public Class frmSelectCity
 
         Dim strStateCode As String = strB
         lstCities.Items.Clear()
-        ' Characters 3-4 of the GStAb value pick the file, grouped alphabetically from us1 to us6.
-        ' The whole value is passed on as the code that each City's CountryCode must equal.
+        ' Characters 3-4 of the GetStateCode value pick the file, grouped alphabetically from us1 to
+        ' us6. The whole value is passed on as the code that each City's CountryCode must equal.
         ' FindLocationId repeats this table and must be kept in step. A value whose characters 3-4
         ' match no entry leaves the list empty.
         If Mid(strStateCode, 3, 2) = "AK" Then ReadingXMLFile("us1", strStateCode)
@@ -471,7 +471,7 @@ Public Class frmSelectCity
 
     Private Sub cboUSStates_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboUSStates.SelectedIndexChanged
         Dim strStateCode As String
-        strStateCode = GStAb(cboUSStates.Text)
+        strStateCode = GetStateCode(cboUSStates.Text)
         GetUSCities(strStateCode)
     End Sub
 
@@ -491,7 +491,7 @@ Public Class frmSelectCity
         ' The US is recognised by its exact display name, the same text the selection handler
         ' tests.
         If cboCountries.Text = "United States of America" Then
-            strStateCode = GStAb(cboUSStates.Text)
+            strStateCode = GetStateCode(cboUSStates.Text)
             If Mid(strStateCode, 3, 2) = "AK" Then GetXMLFileDetails("us1", strStateCode)
             If Mid(strStateCode, 3, 2) = "AL" Then GetXMLFileDetails("us1", strStateCode)
             If Mid(strStateCode, 3, 2) = "AR" Then GetXMLFileDetails("us1", strStateCode)
@@ -549,7 +549,7 @@ Public Class frmSelectCity
             strCountryCode = "UK"
             GetXMLFileDetails("list7", strCountryCode)
         Else
-            strCountryCode = GCnAb(cboCountries.Text)
+            strCountryCode = GetCountryCode(cboCountries.Text)
             If Mid(strCountryCode, 1, 1) = "A" Then GetXMLFileDetails("list1", strCountryCode)
             If Mid(strCountryCode, 1, 1) = "B" Then GetXMLFileDetails("list1", strCountryCode)
             If Mid(strCountryCode, 1, 1) = "C" Then GetXMLFileDetails("list2", strCountryCode)

@@ -82,491 +82,491 @@ Module modRoutines
     ''' Appends without checking for duplicates. PopulateCountries does not clear the list, so
     ''' calling it twice on one ComboBox lists every country twice.
     ''' </summary>
-    Sub AddC(ByVal sA As String, ByVal a As ComboBox)
-        a.Items.Add(sA)
+    Sub AddCountry(ByVal strCountry As String, ByVal cboCountries As ComboBox)
+        cboCountries.Items.Add(strCountry)
     End Sub
 
 
     ''' <summary>
-    ''' The display names added here are the keys GCnAb matches on. A name changed here must be
-    ''' changed there too, spelling included, for example "Pakistand".
+    ''' The display names added here are the keys GetCountryCode matches on. A name changed here
+    ''' must be changed there too, spelling included, for example "Pakistand".
     ''' </summary>
-    Public Sub PopulateCountries(ByVal a As ComboBox)
-        AddC("Afghanistan", a)
-        AddC("Albania", a)
-        AddC("Algeria", a)
-        AddC("American Samoa", a)
-        AddC("Andorra", a)
-        AddC("Angola", a)
-        AddC("Anguilla", a)
-        AddC("Antigua and Barbuda", a)
-        AddC("Argentina", a)
-        AddC("Aruba", a)
-        AddC("Australia", a)
-        AddC("Austria", a)
-        AddC("Azerbaidjan", a)
-        AddC("Bahamas", a)
-        AddC("Bahrain", a)
-        AddC("Bangladesh", a)
-        AddC("Belarus", a)
-        AddC("Belgium", a)
-        AddC("Belize", a)
-        AddC("Benin", a)
-        AddC("Bermuda", a)
-        AddC("Bhutan", a)
-        AddC("Bolivia", a)
-        AddC("Bosnia-Herzegovina", a)
-        AddC("Botswana", a)
-        AddC("Brazil", a)
-        AddC("Brunei Darussalam", a)
-        AddC("Bulgaria", a)
-        AddC("Burkina Faso", a)
-        AddC("Burundi", a)
-        AddC("Cambodia", a)
-        AddC("Cameroon", a)
-        AddC("Canada", a)
-        AddC("Cape Verde", a)
-        AddC("Cayman Islands", a)
-        AddC("Central African Republic", a)
-        AddC("Chad", a)
-        AddC("Chile", a)
-        AddC("China", a)
-        AddC("Christmas Island", a)
-        AddC("Colombia", a)
-        AddC("Comoros", a)
-        AddC("Congo", a)
-        AddC("Congo, Democratic Republic of the", a)
-        AddC("Cook Islands", a)
-        AddC("Costa Rica", a)
-        AddC("Cote D'Ivoire", a)
-        AddC("Croatia", a)
-        AddC("Cuba", a)
-        AddC("Cyprus", a)
-        AddC("Czech Republic", a)
-        AddC("Denmark", a)
-        AddC("Dominica", a)
-        AddC("Dominican Republic", a)
-        AddC("Ecuador", a)
-        AddC("Egypt", a)
-        AddC("El Salvador", a)
-        AddC("Equatorial Guinea", a)
-        AddC("Estonia", a)
-        AddC("Ethiopia", a)
-        AddC("Falkland Islands", a)
-        AddC("Federated States of Micronesia", a)
-        AddC("Fiji", a)
-        AddC("Finland", a)
-        AddC("France", a)
-        AddC("French Guyana", a)
-        AddC("French Polynesia", a)
-        AddC("Gabon", a)
-        AddC("Gambia", a)
-        AddC("Georgia", a)
-        AddC("Germany", a)
-        AddC("Ghana", a)
-        AddC("Gibraltar", a)
-        AddC("Greece", a)
-        AddC("Greenland", a)
-        AddC("Grenada", a)
-        AddC("Guadeloupe", a)
-        AddC("Guatemala", a)
-        AddC("Guinea", a)
-        AddC("Haiti", a)
-        AddC("Honduras", a)
-        AddC("Hungary", a)
-        AddC("Iceland", a)
-        AddC("India", a)
-        AddC("Indonesia", a)
-        AddC("Iran", a)
-        AddC("Iraq", a)
-        AddC("Ireland", a)
-        AddC("Isle of Man", a)
-        AddC("Israel", a)
-        AddC("Italy", a)
-        AddC("Jamaica", a)
-        AddC("Japan", a)
-        AddC("Jordan", a)
-        AddC("Kazakhstan", a)
-        AddC("Kenya", a)
-        AddC("Kuwait", a)
-        AddC("Kyrgyz Republic", a)
-        AddC("Laos", a)
-        AddC("Latvia", a)
-        AddC("Lebanon", a)
-        AddC("Libya", a)
-        AddC("Liechtenstein", a)
-        AddC("Lithuania", a)
-        AddC("Luxembourg", a)
-        AddC("Macedonia", a)
-        AddC("Madagascar", a)
-        AddC("Malawi", a)
-        AddC("Malaysia", a)
-        AddC("Maldives", a)
-        AddC("Mali", a)
-        AddC("Malta", a)
-        AddC("Marshall Islands", a)
-        AddC("Martinique", a)
-        AddC("Mauritania", a)
-        AddC("Mauritius", a)
-        AddC("Mexico", a)
-        AddC("Moldavia", a)
-        AddC("Monaco", a)
-        AddC("Mongolia", a)
-        AddC("Morocco", a)
-        AddC("Mozambique", a)
-        AddC("Myanmar", a)
-        AddC("Nauru", a)
-        AddC("Nepal", a)
-        AddC("Netherlands", a)
-        AddC("Netherlands Antilles", a)
-        AddC("New Caledonia", a)
-        AddC("New Zealand", a)
-        AddC("Nicaragua", a)
-        AddC("Niger", a)
-        AddC("Nigeria", a)
-        AddC("North Korea", a)
-        AddC("Northern Mariana Islands", a)
-        AddC("Norway", a)
-        AddC("Oman", a)
-        AddC("Pakistand", a)
-        AddC("Palau", a)
-        AddC("Panama", a)
-        AddC("Papua New Guinea", a)
-        AddC("Paraguay", a)
-        AddC("Peru", a)
-        AddC("Philippines", a)
-        AddC("Poland", a)
-        AddC("Portugal", a)
-        AddC("Qatar", a)
-        AddC("Reunion", a)
-        AddC("Romania", a)
-        AddC("Russian Federation", a)
-        AddC("S. Georgia & S. Sandwich Isls.", a)
-        AddC("Saint Helena", a)
-        AddC("Saint Kitts & Nevis", a)
-        AddC("Saint Lucia", a)
-        AddC("San Marino", a)
-        AddC("Sao Tome & Principe", a)
-        AddC("Saudi Arabia", a)
-        AddC("Senegal", a)
-        AddC("Serbia and Montenegro", a)
-        AddC("Seychelles", a)
-        AddC("Sierra Leone", a)
-        AddC("Singapore", a)
-        AddC("Slovak Republic", a)
-        AddC("Slovenia", a)
-        AddC("Solomon Islands", a)
-        AddC("Somalia", a)
-        AddC("South Africa", a)
-        AddC("South Korea", a)
-        AddC("Spain", a)
-        AddC("Sri Lanka", a)
-        AddC("Sudan", a)
-        AddC("Suriname", a)
-        AddC("Swaziland", a)
-        AddC("Sweden", a)
-        AddC("Switzerland", a)
-        AddC("Syria", a)
-        AddC("Tadjikistan", a)
-        AddC("Taiwan", a)
-        AddC("Tanzania", a)
-        AddC("Thailand", a)
-        AddC("Togo", a)
-        AddC("Tonga", a)
-        AddC("Trinidad & Tobago", a)
-        AddC("Tunisia", a)
-        AddC("Turkey", a)
-        AddC("Turkmenistan", a)
-        AddC("Turks & Caicos Islands", a)
-        AddC("Tuvalu", a)
-        AddC("Uganda", a)
-        AddC("Ukraine", a)
-        AddC("United Arab Emirates", a)
-        AddC("United Kingdom", a)
-        AddC("United States of America", a)
-        AddC("Uruguay", a)
-        AddC("Uzbekistan", a)
-        AddC("Vanuatu", a)
-        AddC("Venezuela", a)
-        AddC("Vietnam", a)
-        AddC("Wake Island", a)
-        AddC("Western Sahara", a)
-        AddC("Yemen", a)
-        AddC("Zambia", a)
-        AddC("Zimbabwe", a)
+    Public Sub PopulateCountries(ByVal cboCountries As ComboBox)
+        AddCountry("Afghanistan", cboCountries)
+        AddCountry("Albania", cboCountries)
+        AddCountry("Algeria", cboCountries)
+        AddCountry("American Samoa", cboCountries)
+        AddCountry("Andorra", cboCountries)
+        AddCountry("Angola", cboCountries)
+        AddCountry("Anguilla", cboCountries)
+        AddCountry("Antigua and Barbuda", cboCountries)
+        AddCountry("Argentina", cboCountries)
+        AddCountry("Aruba", cboCountries)
+        AddCountry("Australia", cboCountries)
+        AddCountry("Austria", cboCountries)
+        AddCountry("Azerbaidjan", cboCountries)
+        AddCountry("Bahamas", cboCountries)
+        AddCountry("Bahrain", cboCountries)
+        AddCountry("Bangladesh", cboCountries)
+        AddCountry("Belarus", cboCountries)
+        AddCountry("Belgium", cboCountries)
+        AddCountry("Belize", cboCountries)
+        AddCountry("Benin", cboCountries)
+        AddCountry("Bermuda", cboCountries)
+        AddCountry("Bhutan", cboCountries)
+        AddCountry("Bolivia", cboCountries)
+        AddCountry("Bosnia-Herzegovina", cboCountries)
+        AddCountry("Botswana", cboCountries)
+        AddCountry("Brazil", cboCountries)
+        AddCountry("Brunei Darussalam", cboCountries)
+        AddCountry("Bulgaria", cboCountries)
+        AddCountry("Burkina Faso", cboCountries)
+        AddCountry("Burundi", cboCountries)
+        AddCountry("Cambodia", cboCountries)
+        AddCountry("Cameroon", cboCountries)
+        AddCountry("Canada", cboCountries)
+        AddCountry("Cape Verde", cboCountries)
+        AddCountry("Cayman Islands", cboCountries)
+        AddCountry("Central African Republic", cboCountries)
+        AddCountry("Chad", cboCountries)
+        AddCountry("Chile", cboCountries)
+        AddCountry("China", cboCountries)
+        AddCountry("Christmas Island", cboCountries)
+        AddCountry("Colombia", cboCountries)
+        AddCountry("Comoros", cboCountries)
+        AddCountry("Congo", cboCountries)
+        AddCountry("Congo, Democratic Republic of the", cboCountries)
+        AddCountry("Cook Islands", cboCountries)
+        AddCountry("Costa Rica", cboCountries)
+        AddCountry("Cote D'Ivoire", cboCountries)
+        AddCountry("Croatia", cboCountries)
+        AddCountry("Cuba", cboCountries)
+        AddCountry("Cyprus", cboCountries)
+        AddCountry("Czech Republic", cboCountries)
+        AddCountry("Denmark", cboCountries)
+        AddCountry("Dominica", cboCountries)
+        AddCountry("Dominican Republic", cboCountries)
+        AddCountry("Ecuador", cboCountries)
+        AddCountry("Egypt", cboCountries)
+        AddCountry("El Salvador", cboCountries)
+        AddCountry("Equatorial Guinea", cboCountries)
+        AddCountry("Estonia", cboCountries)
+        AddCountry("Ethiopia", cboCountries)
+        AddCountry("Falkland Islands", cboCountries)
+        AddCountry("Federated States of Micronesia", cboCountries)
+        AddCountry("Fiji", cboCountries)
+        AddCountry("Finland", cboCountries)
+        AddCountry("France", cboCountries)
+        AddCountry("French Guyana", cboCountries)
+        AddCountry("French Polynesia", cboCountries)
+        AddCountry("Gabon", cboCountries)
+        AddCountry("Gambia", cboCountries)
+        AddCountry("Georgia", cboCountries)
+        AddCountry("Germany", cboCountries)
+        AddCountry("Ghana", cboCountries)
+        AddCountry("Gibraltar", cboCountries)
+        AddCountry("Greece", cboCountries)
+        AddCountry("Greenland", cboCountries)
+        AddCountry("Grenada", cboCountries)
+        AddCountry("Guadeloupe", cboCountries)
+        AddCountry("Guatemala", cboCountries)
+        AddCountry("Guinea", cboCountries)
+        AddCountry("Haiti", cboCountries)
+        AddCountry("Honduras", cboCountries)
+        AddCountry("Hungary", cboCountries)
+        AddCountry("Iceland", cboCountries)
+        AddCountry("India", cboCountries)
+        AddCountry("Indonesia", cboCountries)
+        AddCountry("Iran", cboCountries)
+        AddCountry("Iraq", cboCountries)
+        AddCountry("Ireland", cboCountries)
+        AddCountry("Isle of Man", cboCountries)
+        AddCountry("Israel", cboCountries)
+        AddCountry("Italy", cboCountries)
+        AddCountry("Jamaica", cboCountries)
+        AddCountry("Japan", cboCountries)
+        AddCountry("Jordan", cboCountries)
+        AddCountry("Kazakhstan", cboCountries)
+        AddCountry("Kenya", cboCountries)
+        AddCountry("Kuwait", cboCountries)
+        AddCountry("Kyrgyz Republic", cboCountries)
+        AddCountry("Laos", cboCountries)
+        AddCountry("Latvia", cboCountries)
+        AddCountry("Lebanon", cboCountries)
+        AddCountry("Libya", cboCountries)
+        AddCountry("Liechtenstein", cboCountries)
+        AddCountry("Lithuania", cboCountries)
+        AddCountry("Luxembourg", cboCountries)
+        AddCountry("Macedonia", cboCountries)
+        AddCountry("Madagascar", cboCountries)
+        AddCountry("Malawi", cboCountries)
+        AddCountry("Malaysia", cboCountries)
+        AddCountry("Maldives", cboCountries)
+        AddCountry("Mali", cboCountries)
+        AddCountry("Malta", cboCountries)
+        AddCountry("Marshall Islands", cboCountries)
+        AddCountry("Martinique", cboCountries)
+        AddCountry("Mauritania", cboCountries)
+        AddCountry("Mauritius", cboCountries)
+        AddCountry("Mexico", cboCountries)
+        AddCountry("Moldavia", cboCountries)
+        AddCountry("Monaco", cboCountries)
+        AddCountry("Mongolia", cboCountries)
+        AddCountry("Morocco", cboCountries)
+        AddCountry("Mozambique", cboCountries)
+        AddCountry("Myanmar", cboCountries)
+        AddCountry("Nauru", cboCountries)
+        AddCountry("Nepal", cboCountries)
+        AddCountry("Netherlands", cboCountries)
+        AddCountry("Netherlands Antilles", cboCountries)
+        AddCountry("New Caledonia", cboCountries)
+        AddCountry("New Zealand", cboCountries)
+        AddCountry("Nicaragua", cboCountries)
+        AddCountry("Niger", cboCountries)
+        AddCountry("Nigeria", cboCountries)
+        AddCountry("North Korea", cboCountries)
+        AddCountry("Northern Mariana Islands", cboCountries)
+        AddCountry("Norway", cboCountries)
+        AddCountry("Oman", cboCountries)
+        AddCountry("Pakistand", cboCountries)
+        AddCountry("Palau", cboCountries)
+        AddCountry("Panama", cboCountries)
+        AddCountry("Papua New Guinea", cboCountries)
+        AddCountry("Paraguay", cboCountries)
+        AddCountry("Peru", cboCountries)
+        AddCountry("Philippines", cboCountries)
+        AddCountry("Poland", cboCountries)
+        AddCountry("Portugal", cboCountries)
+        AddCountry("Qatar", cboCountries)
+        AddCountry("Reunion", cboCountries)
+        AddCountry("Romania", cboCountries)
+        AddCountry("Russian Federation", cboCountries)
+        AddCountry("S. Georgia & S. Sandwich Isls.", cboCountries)
+        AddCountry("Saint Helena", cboCountries)
+        AddCountry("Saint Kitts & Nevis", cboCountries)
+        AddCountry("Saint Lucia", cboCountries)
+        AddCountry("San Marino", cboCountries)
+        AddCountry("Sao Tome & Principe", cboCountries)
+        AddCountry("Saudi Arabia", cboCountries)
+        AddCountry("Senegal", cboCountries)
+        AddCountry("Serbia and Montenegro", cboCountries)
+        AddCountry("Seychelles", cboCountries)
+        AddCountry("Sierra Leone", cboCountries)
+        AddCountry("Singapore", cboCountries)
+        AddCountry("Slovak Republic", cboCountries)
+        AddCountry("Slovenia", cboCountries)
+        AddCountry("Solomon Islands", cboCountries)
+        AddCountry("Somalia", cboCountries)
+        AddCountry("South Africa", cboCountries)
+        AddCountry("South Korea", cboCountries)
+        AddCountry("Spain", cboCountries)
+        AddCountry("Sri Lanka", cboCountries)
+        AddCountry("Sudan", cboCountries)
+        AddCountry("Suriname", cboCountries)
+        AddCountry("Swaziland", cboCountries)
+        AddCountry("Sweden", cboCountries)
+        AddCountry("Switzerland", cboCountries)
+        AddCountry("Syria", cboCountries)
+        AddCountry("Tadjikistan", cboCountries)
+        AddCountry("Taiwan", cboCountries)
+        AddCountry("Tanzania", cboCountries)
+        AddCountry("Thailand", cboCountries)
+        AddCountry("Togo", cboCountries)
+        AddCountry("Tonga", cboCountries)
+        AddCountry("Trinidad & Tobago", cboCountries)
+        AddCountry("Tunisia", cboCountries)
+        AddCountry("Turkey", cboCountries)
+        AddCountry("Turkmenistan", cboCountries)
+        AddCountry("Turks & Caicos Islands", cboCountries)
+        AddCountry("Tuvalu", cboCountries)
+        AddCountry("Uganda", cboCountries)
+        AddCountry("Ukraine", cboCountries)
+        AddCountry("United Arab Emirates", cboCountries)
+        AddCountry("United Kingdom", cboCountries)
+        AddCountry("United States of America", cboCountries)
+        AddCountry("Uruguay", cboCountries)
+        AddCountry("Uzbekistan", cboCountries)
+        AddCountry("Vanuatu", cboCountries)
+        AddCountry("Venezuela", cboCountries)
+        AddCountry("Vietnam", cboCountries)
+        AddCountry("Wake Island", cboCountries)
+        AddCountry("Western Sahara", cboCountries)
+        AddCountry("Yemen", cboCountries)
+        AddCountry("Zambia", cboCountries)
+        AddCountry("Zimbabwe", cboCountries)
     End Sub
 
     ''' <summary>
     ''' Maps a name from PopulateCountries to its two-letter code by exact string match. Every test
     ''' runs with no early exit, and a name not in the list returns Nothing. "Georgia" here is the
-    ''' country; the state of that name is handled in GStAb.
+    ''' country; the state of that name is handled in GetStateCode.
     ''' </summary>
-    Public Function GCnAb(ByVal sA As String) As String
-        If sA = "Afghanistan" Then GCnAb = "AF"
-        If sA = "Albania" Then GCnAb = "AL"
-        If sA = "Algeria" Then GCnAb = "DZ"
-        If sA = "American Samoa" Then GCnAb = "AS"
-        If sA = "Andorra" Then GCnAb = "AD"
-        If sA = "Angola" Then GCnAb = "AO"
-        If sA = "Anguilla" Then GCnAb = "AI"
-        If sA = "Antigua and Barbuda" Then GCnAb = "AG"
-        If sA = "Argentina" Then GCnAb = "AR"
-        If sA = "Aruba" Then GCnAb = "AW"
-        If sA = "Australia" Then GCnAb = "AU"
-        If sA = "Austria" Then GCnAb = "AT"
-        If sA = "Azerbaidjan" Then GCnAb = "AZ"
-        If sA = "Bahamas" Then GCnAb = "BS"
-        If sA = "Bahrain" Then GCnAb = "BH"
-        If sA = "Bangladesh" Then GCnAb = "BD"
-        If sA = "Belarus" Then GCnAb = "BY"
-        If sA = "Belgium" Then GCnAb = "BE"
-        If sA = "Belize" Then GCnAb = "BZ"
-        If sA = "Benin" Then GCnAb = "BJ"
-        If sA = "Bermuda" Then GCnAb = "BM"
-        If sA = "Bhutan" Then GCnAb = "BT"
-        If sA = "Bolivia" Then GCnAb = "BO"
-        If sA = "Bosnia-Herzegovina" Then GCnAb = "BA"
-        If sA = "Botswana" Then GCnAb = "BW"
-        If sA = "Brazil" Then GCnAb = "BR"
-        If sA = "Brunei Darussalam" Then GCnAb = "BN"
-        If sA = "Bulgaria" Then GCnAb = "BG"
-        If sA = "Burkina Faso" Then GCnAb = "BF"
-        If sA = "Burundi" Then GCnAb = "BI"
-        If sA = "Cambodia" Then GCnAb = "KH"
-        If sA = "Cameroon" Then GCnAb = "CM"
-        If sA = "Canada" Then GCnAb = "CA"
-        If sA = "Cape Verde" Then GCnAb = "CV"
-        If sA = "Cayman Islands" Then GCnAb = "KY"
-        If sA = "Central African Republic" Then GCnAb = "CF"
-        If sA = "Chad" Then GCnAb = "TD"
-        If sA = "Chile" Then GCnAb = "CL"
-        If sA = "China" Then GCnAb = "CN"
-        If sA = "Christmas Island" Then GCnAb = "CX"
-        If sA = "Colombia" Then GCnAb = "CO"
-        If sA = "Comoros" Then GCnAb = "KM"
-        If sA = "Congo" Then GCnAb = "CG"
-        If sA = "Congo, Democratic Republic of the" Then GCnAb = "CD"
-        If sA = "Cook Islands" Then GCnAb = "CK"
-        If sA = "Costa Rica" Then GCnAb = "CR"
-        If sA = "Cote D'Ivoire" Then GCnAb = "CI"
-        If sA = "Croatia" Then GCnAb = "HR"
-        If sA = "Cuba" Then GCnAb = "CU"
-        If sA = "Cyprus" Then GCnAb = "CY"
-        If sA = "Czech Republic" Then GCnAb = "CZ"
-        If sA = "Denmark" Then GCnAb = "DK"
-        If sA = "Dominica" Then GCnAb = "DM"
-        If sA = "Dominican Republic" Then GCnAb = "DO"
-        If sA = "Ecuador" Then GCnAb = "EC"
-        If sA = "Egypt" Then GCnAb = "EG"
-        If sA = "El Salvador" Then GCnAb = "SV"
-        If sA = "Equatorial Guinea" Then GCnAb = "GQ"
-        If sA = "Estonia" Then GCnAb = "EE"
-        If sA = "Ethiopia" Then GCnAb = "ET"
-        If sA = "Falkland Islands" Then GCnAb = "FK"
-        If sA = "Federated States of Micronesia" Then GCnAb = "FM"
-        If sA = "Fiji" Then GCnAb = "FJ"
-        If sA = "Finland" Then GCnAb = "FI"
-        If sA = "France" Then GCnAb = "FR"
-        If sA = "French Guyana" Then GCnAb = "GF"
-        If sA = "French Polynesia" Then GCnAb = "PF"
-        If sA = "Gabon" Then GCnAb = "GA"
-        If sA = "Gambia" Then GCnAb = "GM"
-        If sA = "Georgia" Then GCnAb = "GE"
-        If sA = "Germany" Then GCnAb = "DE"
-        If sA = "Ghana" Then GCnAb = "GH"
-        If sA = "Gibraltar" Then GCnAb = "GI"
-        If sA = "Greece" Then GCnAb = "GR"
-        If sA = "Greenland" Then GCnAb = "GL"
-        If sA = "Grenada" Then GCnAb = "GD"
-        If sA = "Guadeloupe" Then GCnAb = "GP"
-        If sA = "Guatemala" Then GCnAb = "GT"
-        If sA = "Guinea" Then GCnAb = "GN"
-        If sA = "Haiti" Then GCnAb = "HT"
-        If sA = "Honduras" Then GCnAb = "HN"
-        If sA = "Hungary" Then GCnAb = "HU"
-        If sA = "Iceland" Then GCnAb = "IS"
-        If sA = "India" Then GCnAb = "IN"
-        If sA = "Indonesia" Then GCnAb = "ID"
-        If sA = "Iran" Then GCnAb = "IR"
-        If sA = "Iraq" Then GCnAb = "IQ"
-        If sA = "Ireland" Then GCnAb = "IE"
-        If sA = "Isle of Man" Then GCnAb = "IM"
-        If sA = "Israel" Then GCnAb = "IL"
-        If sA = "Italy" Then GCnAb = "IT"
-        If sA = "Jamaica" Then GCnAb = "JM"
-        If sA = "Japan" Then GCnAb = "JP"
-        If sA = "Jordan" Then GCnAb = "JO"
-        If sA = "Kazakhstan" Then GCnAb = "KZ"
-        If sA = "Kenya" Then GCnAb = "KE"
-        If sA = "Kuwait" Then GCnAb = "KW"
-        If sA = "Kyrgyz Republic" Then GCnAb = "KG"
-        If sA = "Laos" Then GCnAb = "LA"
-        If sA = "Latvia" Then GCnAb = "LV"
-        If sA = "Lebanon" Then GCnAb = "LB"
-        If sA = "Libya" Then GCnAb = "LY"
-        If sA = "Liechtenstein" Then GCnAb = "LI"
-        If sA = "Lithuania" Then GCnAb = "LT"
-        If sA = "Luxembourg" Then GCnAb = "LU"
-        If sA = "Macedonia" Then GCnAb = "MK"
-        If sA = "Madagascar" Then GCnAb = "MG"
-        If sA = "Malawi" Then GCnAb = "MW"
-        If sA = "Malaysia" Then GCnAb = "MY"
-        If sA = "Maldives" Then GCnAb = "MV"
-        If sA = "Mali" Then GCnAb = "ML"
-        If sA = "Malta" Then GCnAb = "MT"
-        If sA = "Marshall Islands" Then GCnAb = "MH"
-        If sA = "Martinique" Then GCnAb = "MQ"
-        If sA = "Mauritania" Then GCnAb = "MR"
-        If sA = "Mauritius" Then GCnAb = "MU"
-        If sA = "Mexico" Then GCnAb = "MX"
-        If sA = "Moldavia" Then GCnAb = "MD"
-        If sA = "Monaco" Then GCnAb = "MC"
-        If sA = "Mongolia" Then GCnAb = "MN"
-        If sA = "Morocco" Then GCnAb = "MA"
-        If sA = "Mozambique" Then GCnAb = "MZ"
-        If sA = "Myanmar" Then GCnAb = "MM"
-        If sA = "Nauru" Then GCnAb = "NR"
-        If sA = "Nepal" Then GCnAb = "NP"
-        If sA = "Netherlands" Then GCnAb = "NL"
-        If sA = "Netherlands Antilles" Then GCnAb = "AN"
-        If sA = "New Caledonia" Then GCnAb = "NC"
-        If sA = "New Zealand" Then GCnAb = "NZ"
-        If sA = "Nicaragua" Then GCnAb = "NI"
-        If sA = "Niger" Then GCnAb = "NE"
-        If sA = "Nigeria" Then GCnAb = "NG"
-        If sA = "North Korea" Then GCnAb = "KP"
-        If sA = "Northern Mariana Islands" Then GCnAb = "MP"
-        If sA = "Norway" Then GCnAb = "NO"
-        If sA = "Oman" Then GCnAb = "OM"
-        If sA = "Pakistand" Then GCnAb = "PK"
-        If sA = "Palau" Then GCnAb = "PW"
-        If sA = "Panama" Then GCnAb = "PA"
-        If sA = "Papua New Guinea" Then GCnAb = "PG"
-        If sA = "Paraguay" Then GCnAb = "PY"
-        If sA = "Peru" Then GCnAb = "PE"
-        If sA = "Philippines" Then GCnAb = "PH"
-        If sA = "Poland" Then GCnAb = "PL"
-        If sA = "Portugal" Then GCnAb = "PT"
-        If sA = "Qatar" Then GCnAb = "QA"
-        If sA = "Reunion" Then GCnAb = "RE"
-        If sA = "Romania" Then GCnAb = "RO"
-        If sA = "Russian Federation" Then GCnAb = "RU"
-        If sA = "S. Georgia & S. Sandwich Isls." Then GCnAb = "GS"
-        If sA = "Saint Helena" Then GCnAb = "SH"
-        If sA = "Saint Kitts & Nevis" Then GCnAb = "KN"
-        If sA = "Saint Lucia" Then GCnAb = "LC"
-        If sA = "San Marino" Then GCnAb = "SM"
-        If sA = "Sao Tome & Principe" Then GCnAb = "ST"
-        If sA = "Saudi Arabia" Then GCnAb = "SA"
-        If sA = "Senegal" Then GCnAb = "SN"
-        If sA = "Serbia and Montenegro" Then GCnAb = "YI"
-        If sA = "Seychelles" Then GCnAb = "SC"
-        If sA = "Sierra Leone" Then GCnAb = "SL"
-        If sA = "Singapore" Then GCnAb = "SG"
-        If sA = "Slovak Republic" Then GCnAb = "SK"
-        If sA = "Slovenia" Then GCnAb = "SI"
-        If sA = "Solomon Islands" Then GCnAb = "SB"
-        If sA = "Somalia" Then GCnAb = "SO"
-        If sA = "South Africa" Then GCnAb = "ZA"
-        If sA = "South Korea" Then GCnAb = "KR"
-        If sA = "Spain" Then GCnAb = "ES"
-        If sA = "Sri Lanka" Then GCnAb = "LK"
-        If sA = "Sudan" Then GCnAb = "SD"
-        If sA = "Suriname" Then GCnAb = "SR"
-        If sA = "Swaziland" Then GCnAb = "SZ"
-        If sA = "Sweden" Then GCnAb = "SE"
-        If sA = "Switzerland" Then GCnAb = "CH"
-        If sA = "Syria" Then GCnAb = "SY"
-        If sA = "Tadjikistan" Then GCnAb = "TJ"
-        If sA = "Taiwan" Then GCnAb = "TW"
-        If sA = "Tanzania" Then GCnAb = "TZ"
-        If sA = "Thailand" Then GCnAb = "TH"
-        If sA = "Togo" Then GCnAb = "TG"
-        If sA = "Tonga" Then GCnAb = "TO"
-        If sA = "Trinidad & Tobago" Then GCnAb = "TT"
-        If sA = "Tunisia" Then GCnAb = "TN"
-        If sA = "Turkey" Then GCnAb = "TR"
-        If sA = "Turkmenistan" Then GCnAb = "TM"
-        If sA = "Turks & Caicos Islands" Then GCnAb = "TC"
-        If sA = "Tuvalu" Then GCnAb = "TV"
-        If sA = "Uganda" Then GCnAb = "UG"
-        If sA = "Ukraine" Then GCnAb = "UA"
-        If sA = "United Arab Emirates" Then GCnAb = "AE"
-        If sA = "United Kingdom" Then GCnAb = "UK"
-        If sA = "United States of America" Then GCnAb = "US"
-        If sA = "Uruguay" Then GCnAb = "UY"
-        If sA = "Uzbekistan" Then GCnAb = "UZ"
-        If sA = "Vanuatu" Then GCnAb = "VU"
-        If sA = "Venezuela" Then GCnAb = "VE"
-        If sA = "Vietnam" Then GCnAb = "VN"
-        If sA = "Wake Island" Then GCnAb = "WK"
-        If sA = "Western Sahara" Then GCnAb = "EH"
-        If sA = "Yemen" Then GCnAb = "YE"
-        If sA = "Zambia" Then GCnAb = "ZM"
-        If sA = "Zimbabwe" Then GCnAb = "ZW"
+    Public Function GetCountryCode(ByVal strCountry As String) As String
+        If strCountry = "Afghanistan" Then GetCountryCode = "AF"
+        If strCountry = "Albania" Then GetCountryCode = "AL"
+        If strCountry = "Algeria" Then GetCountryCode = "DZ"
+        If strCountry = "American Samoa" Then GetCountryCode = "AS"
+        If strCountry = "Andorra" Then GetCountryCode = "AD"
+        If strCountry = "Angola" Then GetCountryCode = "AO"
+        If strCountry = "Anguilla" Then GetCountryCode = "AI"
+        If strCountry = "Antigua and Barbuda" Then GetCountryCode = "AG"
+        If strCountry = "Argentina" Then GetCountryCode = "AR"
+        If strCountry = "Aruba" Then GetCountryCode = "AW"
+        If strCountry = "Australia" Then GetCountryCode = "AU"
+        If strCountry = "Austria" Then GetCountryCode = "AT"
+        If strCountry = "Azerbaidjan" Then GetCountryCode = "AZ"
+        If strCountry = "Bahamas" Then GetCountryCode = "BS"
+        If strCountry = "Bahrain" Then GetCountryCode = "BH"
+        If strCountry = "Bangladesh" Then GetCountryCode = "BD"
+        If strCountry = "Belarus" Then GetCountryCode = "BY"
+        If strCountry = "Belgium" Then GetCountryCode = "BE"
+        If strCountry = "Belize" Then GetCountryCode = "BZ"
+        If strCountry = "Benin" Then GetCountryCode = "BJ"
+        If strCountry = "Bermuda" Then GetCountryCode = "BM"
+        If strCountry = "Bhutan" Then GetCountryCode = "BT"
+        If strCountry = "Bolivia" Then GetCountryCode = "BO"
+        If strCountry = "Bosnia-Herzegovina" Then GetCountryCode = "BA"
+        If strCountry = "Botswana" Then GetCountryCode = "BW"
+        If strCountry = "Brazil" Then GetCountryCode = "BR"
+        If strCountry = "Brunei Darussalam" Then GetCountryCode = "BN"
+        If strCountry = "Bulgaria" Then GetCountryCode = "BG"
+        If strCountry = "Burkina Faso" Then GetCountryCode = "BF"
+        If strCountry = "Burundi" Then GetCountryCode = "BI"
+        If strCountry = "Cambodia" Then GetCountryCode = "KH"
+        If strCountry = "Cameroon" Then GetCountryCode = "CM"
+        If strCountry = "Canada" Then GetCountryCode = "CA"
+        If strCountry = "Cape Verde" Then GetCountryCode = "CV"
+        If strCountry = "Cayman Islands" Then GetCountryCode = "KY"
+        If strCountry = "Central African Republic" Then GetCountryCode = "CF"
+        If strCountry = "Chad" Then GetCountryCode = "TD"
+        If strCountry = "Chile" Then GetCountryCode = "CL"
+        If strCountry = "China" Then GetCountryCode = "CN"
+        If strCountry = "Christmas Island" Then GetCountryCode = "CX"
+        If strCountry = "Colombia" Then GetCountryCode = "CO"
+        If strCountry = "Comoros" Then GetCountryCode = "KM"
+        If strCountry = "Congo" Then GetCountryCode = "CG"
+        If strCountry = "Congo, Democratic Republic of the" Then GetCountryCode = "CD"
+        If strCountry = "Cook Islands" Then GetCountryCode = "CK"
+        If strCountry = "Costa Rica" Then GetCountryCode = "CR"
+        If strCountry = "Cote D'Ivoire" Then GetCountryCode = "CI"
+        If strCountry = "Croatia" Then GetCountryCode = "HR"
+        If strCountry = "Cuba" Then GetCountryCode = "CU"
+        If strCountry = "Cyprus" Then GetCountryCode = "CY"
+        If strCountry = "Czech Republic" Then GetCountryCode = "CZ"
+        If strCountry = "Denmark" Then GetCountryCode = "DK"
+        If strCountry = "Dominica" Then GetCountryCode = "DM"
+        If strCountry = "Dominican Republic" Then GetCountryCode = "DO"
+        If strCountry = "Ecuador" Then GetCountryCode = "EC"
+        If strCountry = "Egypt" Then GetCountryCode = "EG"
+        If strCountry = "El Salvador" Then GetCountryCode = "SV"
+        If strCountry = "Equatorial Guinea" Then GetCountryCode = "GQ"
+        If strCountry = "Estonia" Then GetCountryCode = "EE"
+        If strCountry = "Ethiopia" Then GetCountryCode = "ET"
+        If strCountry = "Falkland Islands" Then GetCountryCode = "FK"
+        If strCountry = "Federated States of Micronesia" Then GetCountryCode = "FM"
+        If strCountry = "Fiji" Then GetCountryCode = "FJ"
+        If strCountry = "Finland" Then GetCountryCode = "FI"
+        If strCountry = "France" Then GetCountryCode = "FR"
+        If strCountry = "French Guyana" Then GetCountryCode = "GF"
+        If strCountry = "French Polynesia" Then GetCountryCode = "PF"
+        If strCountry = "Gabon" Then GetCountryCode = "GA"
+        If strCountry = "Gambia" Then GetCountryCode = "GM"
+        If strCountry = "Georgia" Then GetCountryCode = "GE"
+        If strCountry = "Germany" Then GetCountryCode = "DE"
+        If strCountry = "Ghana" Then GetCountryCode = "GH"
+        If strCountry = "Gibraltar" Then GetCountryCode = "GI"
+        If strCountry = "Greece" Then GetCountryCode = "GR"
+        If strCountry = "Greenland" Then GetCountryCode = "GL"
+        If strCountry = "Grenada" Then GetCountryCode = "GD"
+        If strCountry = "Guadeloupe" Then GetCountryCode = "GP"
+        If strCountry = "Guatemala" Then GetCountryCode = "GT"
+        If strCountry = "Guinea" Then GetCountryCode = "GN"
+        If strCountry = "Haiti" Then GetCountryCode = "HT"
+        If strCountry = "Honduras" Then GetCountryCode = "HN"
+        If strCountry = "Hungary" Then GetCountryCode = "HU"
+        If strCountry = "Iceland" Then GetCountryCode = "IS"
+        If strCountry = "India" Then GetCountryCode = "IN"
+        If strCountry = "Indonesia" Then GetCountryCode = "ID"
+        If strCountry = "Iran" Then GetCountryCode = "IR"
+        If strCountry = "Iraq" Then GetCountryCode = "IQ"
+        If strCountry = "Ireland" Then GetCountryCode = "IE"
+        If strCountry = "Isle of Man" Then GetCountryCode = "IM"
+        If strCountry = "Israel" Then GetCountryCode = "IL"
+        If strCountry = "Italy" Then GetCountryCode = "IT"
+        If strCountry = "Jamaica" Then GetCountryCode = "JM"
+        If strCountry = "Japan" Then GetCountryCode = "JP"
+        If strCountry = "Jordan" Then GetCountryCode = "JO"
+        If strCountry = "Kazakhstan" Then GetCountryCode = "KZ"
+        If strCountry = "Kenya" Then GetCountryCode = "KE"
+        If strCountry = "Kuwait" Then GetCountryCode = "KW"
+        If strCountry = "Kyrgyz Republic" Then GetCountryCode = "KG"
+        If strCountry = "Laos" Then GetCountryCode = "LA"
+        If strCountry = "Latvia" Then GetCountryCode = "LV"
+        If strCountry = "Lebanon" Then GetCountryCode = "LB"
+        If strCountry = "Libya" Then GetCountryCode = "LY"
+        If strCountry = "Liechtenstein" Then GetCountryCode = "LI"
+        If strCountry = "Lithuania" Then GetCountryCode = "LT"
+        If strCountry = "Luxembourg" Then GetCountryCode = "LU"
+        If strCountry = "Macedonia" Then GetCountryCode = "MK"
+        If strCountry = "Madagascar" Then GetCountryCode = "MG"
+        If strCountry = "Malawi" Then GetCountryCode = "MW"
+        If strCountry = "Malaysia" Then GetCountryCode = "MY"
+        If strCountry = "Maldives" Then GetCountryCode = "MV"
+        If strCountry = "Mali" Then GetCountryCode = "ML"
+        If strCountry = "Malta" Then GetCountryCode = "MT"
+        If strCountry = "Marshall Islands" Then GetCountryCode = "MH"
+        If strCountry = "Martinique" Then GetCountryCode = "MQ"
+        If strCountry = "Mauritania" Then GetCountryCode = "MR"
+        If strCountry = "Mauritius" Then GetCountryCode = "MU"
+        If strCountry = "Mexico" Then GetCountryCode = "MX"
+        If strCountry = "Moldavia" Then GetCountryCode = "MD"
+        If strCountry = "Monaco" Then GetCountryCode = "MC"
+        If strCountry = "Mongolia" Then GetCountryCode = "MN"
+        If strCountry = "Morocco" Then GetCountryCode = "MA"
+        If strCountry = "Mozambique" Then GetCountryCode = "MZ"
+        If strCountry = "Myanmar" Then GetCountryCode = "MM"
+        If strCountry = "Nauru" Then GetCountryCode = "NR"
+        If strCountry = "Nepal" Then GetCountryCode = "NP"
+        If strCountry = "Netherlands" Then GetCountryCode = "NL"
+        If strCountry = "Netherlands Antilles" Then GetCountryCode = "AN"
+        If strCountry = "New Caledonia" Then GetCountryCode = "NC"
+        If strCountry = "New Zealand" Then GetCountryCode = "NZ"
+        If strCountry = "Nicaragua" Then GetCountryCode = "NI"
+        If strCountry = "Niger" Then GetCountryCode = "NE"
+        If strCountry = "Nigeria" Then GetCountryCode = "NG"
+        If strCountry = "North Korea" Then GetCountryCode = "KP"
+        If strCountry = "Northern Mariana Islands" Then GetCountryCode = "MP"
+        If strCountry = "Norway" Then GetCountryCode = "NO"
+        If strCountry = "Oman" Then GetCountryCode = "OM"
+        If strCountry = "Pakistand" Then GetCountryCode = "PK"
+        If strCountry = "Palau" Then GetCountryCode = "PW"
+        If strCountry = "Panama" Then GetCountryCode = "PA"
+        If strCountry = "Papua New Guinea" Then GetCountryCode = "PG"
+        If strCountry = "Paraguay" Then GetCountryCode = "PY"
+        If strCountry = "Peru" Then GetCountryCode = "PE"
+        If strCountry = "Philippines" Then GetCountryCode = "PH"
+        If strCountry = "Poland" Then GetCountryCode = "PL"
+        If strCountry = "Portugal" Then GetCountryCode = "PT"
+        If strCountry = "Qatar" Then GetCountryCode = "QA"
+        If strCountry = "Reunion" Then GetCountryCode = "RE"
+        If strCountry = "Romania" Then GetCountryCode = "RO"
+        If strCountry = "Russian Federation" Then GetCountryCode = "RU"
+        If strCountry = "S. Georgia & S. Sandwich Isls." Then GetCountryCode = "GS"
+        If strCountry = "Saint Helena" Then GetCountryCode = "SH"
+        If strCountry = "Saint Kitts & Nevis" Then GetCountryCode = "KN"
+        If strCountry = "Saint Lucia" Then GetCountryCode = "LC"
+        If strCountry = "San Marino" Then GetCountryCode = "SM"
+        If strCountry = "Sao Tome & Principe" Then GetCountryCode = "ST"
+        If strCountry = "Saudi Arabia" Then GetCountryCode = "SA"
+        If strCountry = "Senegal" Then GetCountryCode = "SN"
+        If strCountry = "Serbia and Montenegro" Then GetCountryCode = "YI"
+        If strCountry = "Seychelles" Then GetCountryCode = "SC"
+        If strCountry = "Sierra Leone" Then GetCountryCode = "SL"
+        If strCountry = "Singapore" Then GetCountryCode = "SG"
+        If strCountry = "Slovak Republic" Then GetCountryCode = "SK"
+        If strCountry = "Slovenia" Then GetCountryCode = "SI"
+        If strCountry = "Solomon Islands" Then GetCountryCode = "SB"
+        If strCountry = "Somalia" Then GetCountryCode = "SO"
+        If strCountry = "South Africa" Then GetCountryCode = "ZA"
+        If strCountry = "South Korea" Then GetCountryCode = "KR"
+        If strCountry = "Spain" Then GetCountryCode = "ES"
+        If strCountry = "Sri Lanka" Then GetCountryCode = "LK"
+        If strCountry = "Sudan" Then GetCountryCode = "SD"
+        If strCountry = "Suriname" Then GetCountryCode = "SR"
+        If strCountry = "Swaziland" Then GetCountryCode = "SZ"
+        If strCountry = "Sweden" Then GetCountryCode = "SE"
+        If strCountry = "Switzerland" Then GetCountryCode = "CH"
+        If strCountry = "Syria" Then GetCountryCode = "SY"
+        If strCountry = "Tadjikistan" Then GetCountryCode = "TJ"
+        If strCountry = "Taiwan" Then GetCountryCode = "TW"
+        If strCountry = "Tanzania" Then GetCountryCode = "TZ"
+        If strCountry = "Thailand" Then GetCountryCode = "TH"
+        If strCountry = "Togo" Then GetCountryCode = "TG"
+        If strCountry = "Tonga" Then GetCountryCode = "TO"
+        If strCountry = "Trinidad & Tobago" Then GetCountryCode = "TT"
+        If strCountry = "Tunisia" Then GetCountryCode = "TN"
+        If strCountry = "Turkey" Then GetCountryCode = "TR"
+        If strCountry = "Turkmenistan" Then GetCountryCode = "TM"
+        If strCountry = "Turks & Caicos Islands" Then GetCountryCode = "TC"
+        If strCountry = "Tuvalu" Then GetCountryCode = "TV"
+        If strCountry = "Uganda" Then GetCountryCode = "UG"
+        If strCountry = "Ukraine" Then GetCountryCode = "UA"
+        If strCountry = "United Arab Emirates" Then GetCountryCode = "AE"
+        If strCountry = "United Kingdom" Then GetCountryCode = "UK"
+        If strCountry = "United States of America" Then GetCountryCode = "US"
+        If strCountry = "Uruguay" Then GetCountryCode = "UY"
+        If strCountry = "Uzbekistan" Then GetCountryCode = "UZ"
+        If strCountry = "Vanuatu" Then GetCountryCode = "VU"
+        If strCountry = "Venezuela" Then GetCountryCode = "VE"
+        If strCountry = "Vietnam" Then GetCountryCode = "VN"
+        If strCountry = "Wake Island" Then GetCountryCode = "WK"
+        If strCountry = "Western Sahara" Then GetCountryCode = "EH"
+        If strCountry = "Yemen" Then GetCountryCode = "YE"
+        If strCountry = "Zambia" Then GetCountryCode = "ZM"
+        If strCountry = "Zimbabwe" Then GetCountryCode = "ZW"
     End Function
 
     ''' <summary>
     ''' Returns "US" followed by the two-letter state code, and callers drop the prefix with
     ''' Mid(..., 3). An empty name or a name not listed returns Nothing.
     ''' </summary>
-    Public Function GStAb(ByVal strA As String) As String
-        If strA = "" Then Exit Function
+    Public Function GetStateCode(ByVal strState As String) As String
+        If strState = "" Then Exit Function
 
-        If strA = "Alabama" Then GStAb = "USAL"
-        If strA = "Alaska" Then GStAb = "USAK"
+        If strState = "Alabama" Then GetStateCode = "USAL"
+        If strState = "Alaska" Then GetStateCode = "USAK"
 
-        If strA = "Arizona" Then GStAb = "USAZ"
-        If strA = "Arkansas" Then GStAb = "USAR"
-        If strA = "California" Then GStAb = "USCA"
-        If strA = "Colorado" Then GStAb = "USCO"
-        If strA = "Connecticut" Then GStAb = "USCT"
-        If strA = "Delaware" Then GStAb = "USDE"
-        If strA = "District of Columbia" Then GStAb = "USDC"
-        If strA = "Florida" Then GStAb = "USFL"
-        If strA = "Georgia" Then GStAb = "USGA"
-        If strA = "Guam" Then GStAb = "USGU"
-        If strA = "Hawaii" Then GStAb = "USHI"
-        If strA = "Idaho" Then GStAb = "USID"
-        If strA = "Illinois" Then GStAb = "USIL"
-        If strA = "Indiana" Then GStAb = "USIN"
-        If strA = "Iowa" Then GStAb = "USIA"
-        If strA = "Kansas" Then GStAb = "USKS"
-        If strA = "Kentucky" Then GStAb = "USKY"
-        If strA = "Louisiana" Then GStAb = "USLA"
-        If strA = "Maine" Then GStAb = "USME"
-        If strA = "Maryland" Then GStAb = "USMD"
-        If strA = "Massachusetts" Then GStAb = "USMA"
-        If strA = "Michigan" Then GStAb = "USMI"
-        If strA = "Minnesota" Then GStAb = "USMN"
-        If strA = "Mississippi" Then GStAb = "USMS"
-        If strA = "Missouri" Then GStAb = "USMO"
-        If strA = "Montana" Then GStAb = "USMT"
-        If strA = "Nebraska" Then GStAb = "USNE"
-        If strA = "Nevada" Then GStAb = "USNV"
-        If strA = "New Hampshire" Then GStAb = "USNH"
-        If strA = "New Jersey" Then GStAb = "USNJ"
-        If strA = "New Mexico" Then GStAb = "USNM"
-        If strA = "New York" Then GStAb = "USNY"
-        If strA = "North Carolina" Then GStAb = "USNC"
-        If strA = "North Dakota" Then GStAb = "USND"
-        If strA = "Ohio" Then GStAb = "USOH"
-        If strA = "Oklahoma" Then GStAb = "USOK"
-        If strA = "Oregon" Then GStAb = "USOR"
-        If strA = "Pennsylvania" Then GStAb = "USPA"
-        If strA = "Puerto Rico" Then GStAb = "USPR"
-        If strA = "Rhode Island" Then GStAb = "USRI"
-        If strA = "South Carolina" Then GStAb = "USSC"
-        If strA = "South Dakota" Then GStAb = "USSD"
-        If strA = "Tennessee" Then GStAb = "USTN"
-        If strA = "Texas" Then GStAb = "USTX"
-        If strA = "Utah" Then GStAb = "USUT"
-        If strA = "U.S. Virgin Islands" Then GStAb = "USVI"
-        If strA = "Vermont" Then GStAb = "USVT"
-        If strA = "Virginia" Then GStAb = "USVA"
-        If strA = "Washington" Then GStAb = "USWA"
-        If strA = "West Virginia" Then GStAb = "USWV"
-        If strA = "Wisconsin" Then GStAb = "USWI"
+        If strState = "Arizona" Then GetStateCode = "USAZ"
+        If strState = "Arkansas" Then GetStateCode = "USAR"
+        If strState = "California" Then GetStateCode = "USCA"
+        If strState = "Colorado" Then GetStateCode = "USCO"
+        If strState = "Connecticut" Then GetStateCode = "USCT"
+        If strState = "Delaware" Then GetStateCode = "USDE"
+        If strState = "District of Columbia" Then GetStateCode = "USDC"
+        If strState = "Florida" Then GetStateCode = "USFL"
+        If strState = "Georgia" Then GetStateCode = "USGA"
+        If strState = "Guam" Then GetStateCode = "USGU"
+        If strState = "Hawaii" Then GetStateCode = "USHI"
+        If strState = "Idaho" Then GetStateCode = "USID"
+        If strState = "Illinois" Then GetStateCode = "USIL"
+        If strState = "Indiana" Then GetStateCode = "USIN"
+        If strState = "Iowa" Then GetStateCode = "USIA"
+        If strState = "Kansas" Then GetStateCode = "USKS"
+        If strState = "Kentucky" Then GetStateCode = "USKY"
+        If strState = "Louisiana" Then GetStateCode = "USLA"
+        If strState = "Maine" Then GetStateCode = "USME"
+        If strState = "Maryland" Then GetStateCode = "USMD"
+        If strState = "Massachusetts" Then GetStateCode = "USMA"
+        If strState = "Michigan" Then GetStateCode = "USMI"
+        If strState = "Minnesota" Then GetStateCode = "USMN"
+        If strState = "Mississippi" Then GetStateCode = "USMS"
+        If strState = "Missouri" Then GetStateCode = "USMO"
+        If strState = "Montana" Then GetStateCode = "USMT"
+        If strState = "Nebraska" Then GetStateCode = "USNE"
+        If strState = "Nevada" Then GetStateCode = "USNV"
+        If strState = "New Hampshire" Then GetStateCode = "USNH"
+        If strState = "New Jersey" Then GetStateCode = "USNJ"
+        If strState = "New Mexico" Then GetStateCode = "USNM"
+        If strState = "New York" Then GetStateCode = "USNY"
+        If strState = "North Carolina" Then GetStateCode = "USNC"
+        If strState = "North Dakota" Then GetStateCode = "USND"
+        If strState = "Ohio" Then GetStateCode = "USOH"
+        If strState = "Oklahoma" Then GetStateCode = "USOK"
+        If strState = "Oregon" Then GetStateCode = "USOR"
+        If strState = "Pennsylvania" Then GetStateCode = "USPA"
+        If strState = "Puerto Rico" Then GetStateCode = "USPR"
+        If strState = "Rhode Island" Then GetStateCode = "USRI"
+        If strState = "South Carolina" Then GetStateCode = "USSC"
+        If strState = "South Dakota" Then GetStateCode = "USSD"
+        If strState = "Tennessee" Then GetStateCode = "USTN"
+        If strState = "Texas" Then GetStateCode = "USTX"
+        If strState = "Utah" Then GetStateCode = "USUT"
+        If strState = "U.S. Virgin Islands" Then GetStateCode = "USVI"
+        If strState = "Vermont" Then GetStateCode = "USVT"
+        If strState = "Virginia" Then GetStateCode = "USVA"
+        If strState = "Washington" Then GetStateCode = "USWA"
+        If strState = "West Virginia" Then GetStateCode = "USWV"
+        If strState = "Wisconsin" Then GetStateCode = "USWI"
     End Function
 
     ''' <summary>
@@ -866,10 +866,10 @@ Module modRoutines
                 strCurrentState = strPreset5State
         End Select
 
-        ' GStAb returns a code such as "USTX", and Mid(..., 3) drops the two-letter prefix, so a
-        ' city with state "Texas" becomes "City, TX". GetCityState applies the same rule.
+        ' GetStateCode returns a code such as "USTX", and Mid(..., 3) drops the two-letter prefix, so
+        ' a city with state "Texas" becomes "City, TX". GetCityState applies the same rule.
         If strCurrentState <> "" Then
-            strCurrentCityState = strCurrentCity + ", " + Mid(GStAb(strCurrentState), 3)
+            strCurrentCityState = strCurrentCity + ", " + Mid(GetStateCode(strCurrentState), 3)
         Else : strCurrentCityState = strCurrentCity
         End If
 
@@ -1091,7 +1091,7 @@ Module modRoutines
     ''' </summary>
     Public Function GetCityState(ByVal aCity As String, ByVal aState As String) As String
         If aState <> "" Then
-            GetCityState = aCity + ", " + Mid(GStAb(aState), 3)
+            GetCityState = aCity + ", " + Mid(GetStateCode(aState), 3)
         Else
             GetCityState = aCity
         End If

@@ -142,9 +142,9 @@ Public Class CityTests
                 Cities.btnHome.PerformClick()
                 If Code.StartsWith("US") AndAlso Code.Length = 4 Then
                     Cities.cboCountries.SelectedItem = "United States of America"
-                    Cities.cboUSStates.SelectedItem = States.Single(Function(s) GStAb(s) = Code)
+                    Cities.cboUSStates.SelectedItem = States.Single(Function(s) GetStateCode(s) = Code)
                 Else
-                    Cities.cboCountries.SelectedItem = Countries.Single(Function(c) GCnAb(c) = Code)
+                    Cities.cboCountries.SelectedItem = Countries.Single(Function(c) GetCountryCode(c) = Code)
                 End If
                 Cities.lstCities.SelectedItem = City.GetAttribute("Name")
                 Assert.Equal(City.GetAttribute("Name"), Cities.lstCities.Text)
