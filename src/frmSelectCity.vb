@@ -321,9 +321,8 @@ Public Class frmSelectCity
     ''' <summary>
     ''' Clears the list before loading, so repeated calls for the same state do not pile up entries.
     ''' </summary>
-    Private Sub GetUSCities(ByVal strB As String)
+    Private Sub GetUSCities(ByVal strStateCode As String)
 
-        Dim strStateCode As String = strB
         lstCities.Items.Clear()
         ' Characters 3-4 of the GetStateCode value pick the file, grouped alphabetically from us1 to
         ' us6. The whole value is passed on as the code that each City's CountryCode must equal.
