@@ -86,9 +86,8 @@ Module modDownloading
             If Not objHttpWResponse Is Nothing Then objHttpWResponse.Close()
          End Try
       Else
-         ' Style 48 is MsgBoxStyle.Exclamation. This branch is also taken when the probe site
-         ' itself fails to answer with 200 OK.
-         MsgBox("You do not have an active Internet connection. Establish an Internet connection or put your device into a cradle attached to an Internet-connected PC.", 48, "Weather Center")
+         ' This branch is also taken when the probe site itself fails to answer with 200 OK.
+         MsgBox("You do not have an active Internet connection. Establish an Internet connection or put your device into a cradle attached to an Internet-connected PC.", MsgBoxStyle.Exclamation, "Weather Center")
       End If
    End Sub
 
@@ -149,9 +148,8 @@ Module modDownloading
             If Not objHttpWResponse Is Nothing Then objHttpWResponse.Close()
          End Try
       Else
-         ' Style 48 is MsgBoxStyle.Exclamation. This branch is also taken when the probe site
-         ' itself fails to answer with 200 OK.
-         MsgBox("You do not have an active Internet connection. Establish an Internet connection or put your device into a cradle attached to an Internet-connected PC.", 48, "Weather Center")
+         ' This branch is also taken when the probe site itself fails to answer with 200 OK.
+         MsgBox("You do not have an active Internet connection. Establish an Internet connection or put your device into a cradle attached to an Internet-connected PC.", MsgBoxStyle.Exclamation, "Weather Center")
       End If
    End Sub
 
