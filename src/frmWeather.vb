@@ -216,7 +216,6 @@ Partial Public Class frmWeather
     ''' </summary>
     Private Function GetUVIdx(ByVal strUVIdx As String) As String
 
-        Dim strUVIdxTemp As String
         Dim strUVIdxPhrase As String
 
         Select Case strUVIdx
@@ -247,9 +246,7 @@ Partial Public Class frmWeather
         End Select
 
         'Return a string with the UV index and UV index phrase.
-        strUVIdxTemp = strUVIdx & ", " & strUVIdxPhrase
-
-        GetUVIdx = strUVIdxTemp
+        GetUVIdx = strUVIdx & ", " & strUVIdxPhrase
 
     End Function
 

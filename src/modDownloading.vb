@@ -159,12 +159,9 @@ Module modDownloading
    ''' comma-free text returns False and saves nothing.
    ''' </summary>
    Public Function ParseConditionsData(ByVal WebPage As String, ByVal ConditionsData As tConditionsRecord) As Boolean
-      Dim response As String
-      Dim szWebPage As String
       Dim strHtml As String
       Dim iComma As Long
-      szWebPage = WebPage
-      strHtml = szWebPage
+      strHtml = WebPage
       ParseConditionsData = False
       'Look for commas
       iComma = InStr(1, strHtml, ",")
@@ -329,12 +326,9 @@ Module modDownloading
    ''' current slot. Empty or comma-free text returns False and saves nothing.
    ''' </summary>
    Public Function ParseData(ByVal WebPage As String, ByVal WeatherData As tForecastRecord) As Boolean
-      Dim response As String
-      Dim szWebPage As String
       Dim strHtml As String
       Dim iComma As Long
-      szWebPage = WebPage
-      strHtml = szWebPage
+      strHtml = WebPage
       ParseData = False
       'Look for commas
       iComma = InStr(1, strHtml, ",")
